@@ -65,10 +65,10 @@ Public Class OBJFlc
                             Dim ffi As New IO.FileInfo(m_filename)
                             Dim im As New LMGal.OBJGal.GalImage
                             im.description = ffi.Name
-                            ' The name is cut at the first "." in the whole path, so C:\a\clip.png
+                            ' The name is cut at the last "." in the path, so C:\a\clip.png
                             ' becomes C:\a\clip_thumb.jpg. A path with no "." throws here, and
                             ' Load returns False.
-                            im.thumbfilename = m_filename.Substring(0, m_filename.IndexOf(".")) + "_thumb.jpg"
+                            im.thumbfilename = m_filename.Substring(0, m_filename.LastIndexOf(".")) + "_thumb.jpg"
                             ' The stored relative path is kept as the web name, while m_filename
                             ' holds the absolute one.
                             im.webfilename = retstr
