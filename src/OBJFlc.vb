@@ -303,8 +303,8 @@ endoblock:
     ''' The default is 300 by 250, and the replacement may overwrite it through the ByRef arguments.
     ''' </summary>
     Public Overrides Sub GetDefaultWH(ByRef w As Integer, ByRef h As Integer)
-        w = CInt(300)
-        h = CInt(250)
+        w = 300
+        h = 250
         If (m_switchobject IsNot Nothing) Then
             m_switchobject.GetDefaultWH(w, h)
         End If
