@@ -96,8 +96,7 @@ Public Class OBJFlc
             ' A malformed speed line is ignored here, so delaytime stays at 1000 ms and Load
             ' carries on.
             Try
-                Dim separator As String() = New String() {" "}
-                tbstr = retstr.Split(separator, StringSplitOptions.RemoveEmptyEntries)
+                tbstr = retstr.Split(New String() {" "}, StringSplitOptions.RemoveEmptyEntries)
                 ' A nonzero first value overrides the second, so delaytime becomes 1000000 / pass.
                 ' For example, pass 500 gives fspeed 0.5 and a delay of 2000 ms, and pass 0 with
                 ' fspeed 4 gives 250 ms.
